@@ -72,7 +72,7 @@ EndSub:
         Dim qWht As String : a_DivRGB(Color.WhiteSmoke, nRGB(1), nRGB(2), nRGB(3)) : qWht = q_Mid((nRGB(1) + 1000).ToString, 2, 3) & q_Mid((nRGB(2) + 1000).ToString, 2, 3) & q_Mid((nRGB(3) + 1000).ToString, 2, 3)
 
         ' The line order forms the settings layout; a loaded file replaces this whole text.
-        qZza_ClpStr = vbTab & qBck & vbCrLf & vbTab & qWht + vbCrLf + "ＭＳ ゴシック" & vbCrLf & "32" & vbCrLf & "False" & vbCrLf & "False" & vbCrLf & "False"
+        qZza_ClpStr = vbTab & qBck & vbCrLf & vbTab & qWht & vbCrLf & "ＭＳ ゴシック" & vbCrLf & "32" & vbCrLf & "False" & vbCrLf & "False" & vbCrLf & "False"
     End Function
 
 End Module
